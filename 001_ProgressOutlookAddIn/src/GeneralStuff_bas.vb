@@ -146,6 +146,12 @@ Module GeneralStuff_bas
                     Else
                         strServerLib = "Network Library=dbnmpntw;"
                     End If
+                    ' Mono's SqlClient refuses the Network Library keyword and takes the same choice
+                    ' as a prefix of the server name.
+                    If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                        strServer = IIf(strServerLib.Contains("dbmssocn"), "tcp:", "np:") & strServer
+                        strServerLib = ""
+                    End If
 
 
                     ' Security defaults to Trusted, so a SQL login is used only when the setting
@@ -159,9 +165,9 @@ Module GeneralStuff_bas
                     ' credentials keeps the string well formed.
                     strConnection += strServerLib
                     If TORSATRARegistryHelper.GetRegValue("Security", "Trusted") = "Trusted" Then
-                        strConnectionSec = "Data Source=" & strServer & ";Initial Catalog=" & strDB & ";Integrated Security=SSPI;"
+                        strConnectionSec = "Data Source=" & strServer & ";Initial Catalog=" & strDBSec & ";Integrated Security=SSPI;"
                     Else
-                        strConnectionSec = "Data Source=" & strServer & ";Initial Catalog=" & strDB & ";User Id=" & TORSATRARegistryHelper.GetRegValue("SQLUser", "") & ";Password=" & TORSATRARegistryHelper.GetRegValue("SQLPass", "") & ";Persist Security Info = True;"
+                        strConnectionSec = "Data Source=" & strServer & ";Initial Catalog=" & strDBSec & ";User Id=" & TORSATRARegistryHelper.GetRegValue("SQLUser", "") & ";Password=" & TORSATRARegistryHelper.GetRegValue("SQLPass", "") & ";Persist Security Info = True;"
                     End If
                     strConnectionSec += strServerLib
                 End If

@@ -45,9 +45,6 @@ Public Class ProgressContactSave_frm
         End Set
     End Property
 
-    ''' <summary>
-    ''' The address matched against Contacts.ContactsEmail; set it before the form loads.
-    ''' </summary>
     Public Property strToEmail() As String
         Get
             Return Me.m_strToEmail
@@ -126,7 +123,7 @@ Public Class ProgressContactSave_frm
             'First ensure that we actually have contacts with these email addresses
             For int As Integer = 1 To olMailItem.Recipients.Count
 
-                Dim strEmail As String = strToEmail
+                Dim strEmail As String = olMailItem.Recipients.Item(int).Address
 
                 ' Once a count is not exactly 1, no more counts run, so blnHasOne stays False. A
                 ' count of 0 or of 2 or more both clear it.

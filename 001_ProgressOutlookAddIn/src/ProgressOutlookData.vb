@@ -505,3 +505,96 @@ Public Class Title
         End Try
     End Sub
 End Class
+
+
+''' <summary>
+''' A person's primary address; nothing reads its details yet.
+''' </summary>
+Public Class Address
+End Class
+
+
+''' <summary>
+''' One e-mail filed in Messages_Message, with its recipients and the records it is linked to.
+''' </summary>
+Public Class ProgressMessage
+
+    Public Property MessageID As Long
+    Public Property MessageType As MessageType
+    Public Property Message As String
+    Public Property Subject As String
+    Public Property MessageFrom As String
+    Public Property MessageFromEmail As String
+    Public Property TimeSent As DateTime
+    Public Property Folder As String
+    Public Property Contact As String
+    Public Property MessageFormat As EmailMessageFormat
+    Public Property OutlookID As String
+    Public Property Recipients As MessageRecipients
+    Public Property Associations As MessageAssociations
+
+    ' Base Class Methods
+    Public Sub New()
+        MessageID = 0
+        MessageType = MessageType.Email
+        Message = ""
+        Subject = ""
+        MessageFrom = ""
+        MessageFromEmail = ""
+        TimeSent = Now
+        Folder = ""
+        Contact = ""
+        MessageFormat = EmailMessageFormat.Plain
+        OutlookID = ""
+        Recipients = New MessageRecipients
+        Associations = New MessageAssociations
+    End Sub
+
+    ''' <summary>
+    ''' Writes the message under the next "Messages" number, then its recipients and associations,
+    ''' in one transaction of its own, and sets glb_EmailSaved. On an error the work is rolled back
+    ''' and the error shown.
+    ''' </summary>
+    Public Sub Save(ByVal blnFromSend As Boolean)
+        Dim objCmd As SqlCommand
+        Dim tmpCon As SqlConnection = g_cnn.Open
+        Dim sqlTrans As SqlTransaction = tmpCon.BeginTransaction
+
+        glb_EmailSaved = False
+        Try
+            MessageID = GetNextNumber("Messages", tmpCon, sqlTrans)
+
+            objCmd = New SqlCommand("INSERT INTO Messages_Message (MessageID, MessageType, Message, Subject, MessageFrom, MessageFromEmail, TimeSent, Folder, Contact, MessageFormat, OutlookID)" & _
+                " VALUES (@MessageID, @MessageType, @Message, @Subject, @MessageFrom, @MessageFromEmail, @TimeSent, @Folder, @Contact, @MessageFormat, @OutlookID)", tmpCon, sqlTrans)
+            With objCmd.Parameters
+                .AddWithValue("@MessageID", MessageID)
+                .AddWithValue("@MessageType", CInt(MessageType))
+                .AddWithValue("@Message", Message)
+                .AddWithValue("@Subject", Subject)
+                .AddWithValue("@MessageFrom", MessageFrom)
+                .AddWithValue("@MessageFromEmail", MessageFromEmail)
+                .AddWithValue("@TimeSent", TimeSent)
+                .AddWithValue("@Folder", Folder)
+                .AddWithValue("@Contact", Contact)
+                .AddWithValue("@MessageFormat", CInt(MessageFormat))
+                .AddWithValue("@OutlookID", OutlookID)
+            End With
+            objCmd.ExecuteNonQuery()
+
+            Recipients.Save(MessageID, tmpCon, sqlTrans, blnFromSend)
+            Associations.Save(MessageID, tmpCon, sqlTrans, blnFromSend)
+
+            sqlTrans.Commit()
+            glb_EmailSaved = True
+
+        Catch ex As Exception
+            sqlTrans.Rollback()
+            MsgBox("Error In ProgressPlus.ProgressMessage.Save" & vbNewLine & ex.Message.ToString)
+
+        Finally
+            tmpCon.Close()
+
+        End Try
+    End Sub
+
+End Class

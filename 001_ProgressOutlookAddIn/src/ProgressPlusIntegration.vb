@@ -83,6 +83,26 @@ Public Class ProgressPlusIntegration
     End Function
 
     ''' <summary>
+    ''' Files the selected e-mail through ProgressContactPick_frm, for the address in the box.
+    ''' </summary>
+    Private Sub btnUpdatePP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdatePP.Click
+        Try
+            Dim olMail As Microsoft.Office.Interop.Outlook.MailItem = OutlookAppObj.ActiveExplorer.Selection.Item(1)
+            Dim objForm As New ProgressContactPick_frm
+            objForm.strFromEmail = txtEmail.Text
+            objForm.strToEmail = olMail.To
+            objForm.strSubject = olMail.Subject
+            objForm.strBody = olMail.Body
+            objForm.strDateReceived = olMail.ReceivedTime.ToString
+            objForm.strOutlookID = olMail.EntryID
+            objForm.blnReceivedEmail = True
+            objForm.ShowDialog()
+        Catch ex As Exception
+            MsgBox("Error In ProgressOutlookAddIn.ProgressPlusIntegration.btnUpdatePP_Click" & vbCrLf & ex.Message.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Raised by Add-in Express when the Outlook selection changes, so the box follows the selected
     ''' message.
     ''' </summary>
