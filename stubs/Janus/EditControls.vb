@@ -17,6 +17,7 @@ Namespace Windows.GridEX.EditControls
 
         Private m_objDropDownList As New GridEX
         Private m_objValue As Object
+        Private m_blnEntered As Boolean
 
         Public Event ValueChanged As EventHandler
 
@@ -62,9 +63,40 @@ Namespace Windows.GridEX.EditControls
             End Get
         End Property
 
+        ''' <summary>
+        ''' A drop-down list with no item selected shows no text.
+        ''' </summary>
+        Public Overrides Property Text As String
+            Get
+                If DropDownStyle = ComboBoxStyle.DropDownList AndAlso SelectedIndex < 0 Then Return ""
+                Return MyBase.Text
+            End Get
+            Set(ByVal value As String)
+                MyBase.Text = value
+            End Set
+        End Property
+
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
             m_objDropDownList.m_intCurrentRow = SelectedIndex
             MyBase.OnSelectedIndexChanged(e)
+        End Sub
+
+        ''' <summary>
+        ''' Validation follows the user leaving the control, so it is raised only once the control
+        ''' has been entered.
+        ''' </summary>
+        Protected Overrides Sub OnEnter(ByVal e As EventArgs)
+            m_blnEntered = True
+            MyBase.OnEnter(e)
+        End Sub
+
+        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+            If m_blnEntered Then MyBase.OnValidating(e)
+        End Sub
+
+        Protected Overrides Sub OnValidated(ByVal e As EventArgs)
+            If m_blnEntered Then MyBase.OnValidated(e)
+            m_blnEntered = False
         End Sub
 
         Protected Overrides Sub OnSelectedValueChanged(ByVal e As EventArgs)

@@ -11,6 +11,7 @@ Public Class Dialogs
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly m_colSteps As New Queue(Of Action(Of Form))
     Private ReadOnly m_colSeen As New List(Of Form)
+    Private m_dteSeen As Date
     Private WithEvents m_objTimer As New Timer With {.Interval = 50}
 
     Public Sub New(ByVal ParamArray arrSteps() As Action(Of Form))
@@ -29,16 +30,27 @@ Public Class Dialogs
     End Function
 
     Private Sub m_objTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_objTimer.Tick
-        For Each objForm As Form In Application.OpenForms
-            If objForm.Modal AndAlso objForm.Visible AndAlso Not m_colSeen.Contains(objForm) Then
-                m_colSeen.Add(objForm)
-                Dim objText As FieldInfo = objForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Messages.Add(If(objText Is Nothing, objForm.Name, CStr(objText.GetValue(objForm))))
-                Dim objStep As Action(Of Form) = If(m_colSteps.Count > 0, m_colSteps.Dequeue, Answer(DialogResult.Cancel))
-                objForm.BeginInvoke(objStep, objForm)
-                Exit For
-            End If
-        Next
+        Dim objTop As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(objForm) objForm.Modal AndAlso objForm.Visible)
+        If objTop Is Nothing Then
+            Exit Sub
+        ElseIf m_colSeen.Contains(objTop) Then
+            ' A window its step left open for long is closed, so that no test waits for ever.
+            If Now > m_dteSeen.AddSeconds(20) Then objTop.Close()
+            Exit Sub
+        End If
+        m_colSeen.Add(objTop)
+        m_dteSeen = Now
+        Dim objText As FieldInfo = objTop.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Messages.Add(If(objText Is Nothing, objTop.Name, CStr(objText.GetValue(objTop))))
+        Dim objStep As Action(Of Form) = If(m_colSteps.Count > 0, m_colSteps.Dequeue, Answer(DialogResult.Cancel))
+        objTop.BeginInvoke(New Action(Sub()
+                                          Try
+                                              objStep(objTop)
+                                          Catch ex As Exception
+                                              Messages.Add("Step failed: " & ex.Message)
+                                              objTop.Close()
+                                          End Try
+                                      End Sub))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
