@@ -183,12 +183,23 @@ Namespace Windows.GridEX
             End Set
         End Property
 
+        ''' <summary>
+        ''' The columns are added again in the new order: Mono's DataGridView does not keep a
+        ''' DisplayIndex set in code.
+        ''' </summary>
         Public Property Position As Integer
             Get
-                Return DisplayIndex
+                Return Index
             End Get
             Set(ByVal value As Integer)
-                DisplayIndex = value
+                Dim objGrid As DataGridView = DataGridView
+                Dim colColumns As New List(Of DataGridViewColumn)
+                For Each objCol As DataGridViewColumn In objGrid.Columns
+                    If objCol IsNot Me Then colColumns.Add(objCol)
+                Next
+                colColumns.Insert(value, Me)
+                objGrid.Columns.Clear()
+                objGrid.Columns.AddRange(colColumns.ToArray)
             End Set
         End Property
     End Class
