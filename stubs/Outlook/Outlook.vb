@@ -85,12 +85,6 @@ End Class
 Public Class Selection
     Friend m_colItems As New List(Of Object)
 
-    Public ReadOnly Property Count As Integer
-        Get
-            Return m_colItems.Count
-        End Get
-    End Property
-
     ''' <summary>
     ''' 1-based, as in Outlook; out of range throws.
     ''' </summary>
