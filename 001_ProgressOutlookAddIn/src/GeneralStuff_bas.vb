@@ -350,6 +350,9 @@ ExitFunction:
                 Dim TORSATRAKey As Microsoft.Win32.RegistryKey = RegKey.CreateSubKey("Solbeno Calvavex Solutions Ltd")
                 Dim ProgressKey As Microsoft.Win32.RegistryKey = TORSATRAKey.CreateSubKey("ProgressPlus")
                 ValBack = CType(ProgressKey.GetValue(strKey, strDefault), String)
+                ProgressKey.Close()
+                TORSATRAKey.Close()
+                RegKey.Close()
 
             Catch ex As Exception
                 Throw ex

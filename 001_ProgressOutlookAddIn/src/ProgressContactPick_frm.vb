@@ -346,8 +346,8 @@ Public Class ProgressContactPick_frm
         Try
 
             ' Unchecked means the domain list is showing, so this click switches to all customers
-            ' and suppliers.
-            If chkShowAll.Checked = False Then
+            ' and suppliers. Without an at sign there is no domain, so the full list stays.
+            If chkShowAll.Checked = False Or Not txtEmailAddress.Text.Contains("@") Then
 
                 strSQL = "SELECT Customers.CustName +  ' (C)' AS Display, Customers.CustID AS ContactsID, 'C' AS ContactsType, Customers.CustName AS Company, 'CatchAll' AS ContactsFirstName, '' AS ContactsLastName FROM Customers UNION All " & _
                     "SELECT Suppliers.SuppName + ' (S)' AS Display, Suppliers.SuppID AS ContactsID, 'S' AS ContactsType, Suppliers.SuppName AS Company, 'CatchAll' AS ContactsFirstName, '' AS ContactsLastName FROM Suppliers ORDER BY Display"

@@ -67,7 +67,7 @@ Public Class MessageRecipient
     Public Sub New(ByVal row As DataRow)
         Try
             MessageID = 0
-            Email = row("Email")
+            Email = NullToValue(row("Email"), "")
             RecipientName = row("ContactsFirstName") & " " & row("ContactsLastName")
             RecipientType = "to"
             Folder = "Archive"
@@ -401,7 +401,9 @@ Public Class Contact
         Try
             ' The check, insert and update share one transaction, so a new contact is never
             ' left inserted without its details.
-            If Person.ContactExists(ID, Type, GetFullName, tmpCon, sqlTrans) = False Then
+            ' The names are joined untrimmed, as ContactExists joins the columns, so a contact
+            ' with one name empty is still found.
+            If Person.ContactExists(ID, Type, FirstName & " " & LastName, tmpCon, sqlTrans) = False Then
                 strSQL = "INSERT INTO Contacts (ContactsID, ContactsType, ContactsFirstName, ContactsLastName) VALUES (" & _
                     SQLStringInput(ID, False, False) & "," & SQLStringInput(Type, True, False) & "," & SQLStringInput(FirstName, False, False) & "," & SQLStringInput(LastName, False, False) & ");"
 

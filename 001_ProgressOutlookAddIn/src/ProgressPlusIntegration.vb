@@ -42,6 +42,7 @@ Public Class ProgressPlusIntegration
                     If Not colSelected Is Nothing Then
                         Runtime.InteropServices.Marshal.ReleaseComObject(colSelected)
                     End If
+                    Runtime.InteropServices.Marshal.ReleaseComObject(OutExp)
                 End Try
             End If
             If tmpEvent Is Nothing Then
@@ -62,6 +63,7 @@ Public Class ProgressPlusIntegration
 
                 olNameSpace = OutlookAppObj.GetNamespace("MAPI")
                 sUser = olNameSpace.CurrentUser.Address
+                Runtime.InteropServices.Marshal.ReleaseComObject(olNameSpace)
                 If InStr(UCase(sUser), "/CN=") > 0 Then
                     sUser = Mid(sUser, InStrRev(UCase(sUser), "/CN=") + 4)
                 End If

@@ -14,6 +14,11 @@ Public Class DataTests
         Dim objData As DataTable = Rows("SELECT ContactsEmail, ContactsTelNo, AddressName FROM Contacts WHERE ContactsID = 'BETA01'")
         Assert.Equal(1, objData.Rows.Count)
         Assert.Equal({"eve@beta-eng.com", "0161 555 0101", "Default"}, objData.Rows(0).ItemArray)
+
+        Dim objNoFirstName As New Contact With {.ID = "BETA01", .Type = "C", .LastName = "Accounts"}
+        objNoFirstName.Save()
+        objNoFirstName.Save()
+        Assert.Equal(1, Rows("SELECT * FROM Contacts WHERE ContactsLastName = 'Accounts'").Rows.Count)
     End Sub
 
     <Fact>

@@ -131,6 +131,16 @@ Public Class PickFormTests
                                                        objPick.Close()
                                                    End Sub)
         Assert.Equal({"True Acme Ltd (C)|Beta Engineering (C)|Pack Right Ltd (S)|Steel Supplies Ltd (S) Acme Ltd", "False Acme Ltd (C) Acme Ltd"}, colListed)
+
+        colListed.Clear()
+        Dim colShown As List(Of String) = ShowWith(NewPickForm("ann.lee"), Dialogs.Click("btnCatchAll"), Sub(objForm)
+                                                                                                     Dim objPick As ProgressContactPick_frm = objForm
+                                                                                                     ClickOn(objPick.chkShowAll)
+                                                                                                     colListed.Add(objPick.chkShowAll.Checked & " " & Listed(objPick))
+                                                                                                     objPick.Close()
+                                                                                                 End Sub)
+        Assert.Equal({"Messagebox_frm", "ProgressContactPick_frm"}, colShown)
+        Assert.Equal({"True Acme Ltd (C)|Beta Engineering (C)|Pack Right Ltd (S)|Steel Supplies Ltd (S)"}, colListed)
     End Sub
 
 End Class
