@@ -104,7 +104,7 @@ Public Class ProgressContactSave_frm
             ' Add any initialization after the InitializeComponent() call.
 
         Catch Ex As Exception
-            MsgBox("Error In ProgressOutlookAddIn.ProgressContactPick_frm.New" & Chr(13) & Chr(10) & Ex.Message.ToString)
+            MsgBox("Error In ProgressOutlookAddIn.ProgressContactPick_frm.New" & vbCrLf & Ex.Message.ToString)
         End Try
 
     End Sub
@@ -214,7 +214,7 @@ Public Class ProgressContactSave_frm
                 'only one so check it to be included
                 Dim objRows() As Janus.Windows.GridEX.GridEXRow = Me.gridExEmail.GetRows()
                 For intRows As Integer = 0 To objRows.Length - 1
-                    CType(objRows(intRows), Janus.Windows.GridEX.GridEXRow).Cells("Include").Value = True
+                    objRows(intRows).Cells("Include").Value = True
                 Next
             End If
 
@@ -225,7 +225,7 @@ Public Class ProgressContactSave_frm
             End If
 
         Catch Ex As Exception
-            MsgBox("Error In ProgressOutlookAddIn.ProgressContactSave_frm.ProgressContactSave_frm_Load" & Chr(13) & Chr(10) & Ex.Message.ToString)
+            MsgBox("Error In ProgressOutlookAddIn.ProgressContactSave_frm.ProgressContactSave_frm_Load" & vbCrLf & Ex.Message.ToString)
         Finally
             ' Also runs after the Exit Sub above, so the connection is closed on every path.
             cn.Close()
@@ -239,7 +239,7 @@ Public Class ProgressContactSave_frm
             blnSendEmail = False
             Me.Close()
         Catch Ex As Exception
-            MsgBox("Error In ProgressOutlookAddIn.ProgressContactSave_frm.btnClose_Click" & Chr(13) & Chr(10) & Ex.Message.ToString)
+            MsgBox("Error In ProgressOutlookAddIn.ProgressContactSave_frm.btnClose_Click" & vbCrLf & Ex.Message.ToString)
         End Try
 
     End Sub
@@ -297,7 +297,7 @@ Public Class ProgressContactSave_frm
                 Me.Close()
             End If
         Catch Ex As Exception
-            MsgBox("Error In ProgressOutlookAddIn.ProgressContactSave_frm.btnEmail_Click" & Chr(13) & Chr(10) & Ex.Message.ToString)
+            MsgBox("Error In ProgressOutlookAddIn.ProgressContactSave_frm.btnEmail_Click" & vbCrLf & Ex.Message.ToString)
         End Try
     End Sub
 
