@@ -18,7 +18,7 @@ Module GeneralStuff_bas
         Private m_ServerName As String
         Private m_DatabaseName As String
         Private m_Trusted As Boolean
-        Private m_UsedID As String
+        Private m_UserID As String
         Private m_Password As String
 
         Public Property ServerName() As String
@@ -48,12 +48,12 @@ Module GeneralStuff_bas
             End Set
         End Property
 
-        Public Property UsedID() As String
+        Public Property UserID() As String
             Get
-                Return m_UsedID
+                Return m_UserID
             End Get
             Set(ByVal Value As String)
-                m_UsedID = Value
+                m_UserID = Value
             End Set
         End Property
 
@@ -71,7 +71,7 @@ Module GeneralStuff_bas
             Me.ServerName = "BMSSQLSERVER"
             Me.DatabaseName = "DotNetData"
             Me.Trusted = False
-            Me.UsedID = ""
+            Me.UserID = ""
             Me.Password = ""
         End Sub
 

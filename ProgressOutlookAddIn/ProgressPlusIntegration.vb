@@ -24,7 +24,7 @@ Public Class ProgressPlusIntegration
         Dim strEmailAddress As String = ""
 
         Try
-            Dim tmpEvent As Object = Nothing
+            Dim objSelectedItem As Object = Nothing
             Dim OutExp As Microsoft.Office.Interop.Outlook.Explorer
 
             OutExp = OutlookAppObj.ActiveExplorer
@@ -35,8 +35,8 @@ Public Class ProgressPlusIntegration
                 Try
                     colSelected = OutlookAppObj.ActiveExplorer.Selection
                     ' Selection is 1-based. An empty selection throws here, and the empty Catch
-                    ' leaves tmpEvent as Nothing.
-                    tmpEvent = colSelected.Item(1)
+                    ' leaves objSelectedItem as Nothing.
+                    objSelectedItem = colSelected.Item(1)
                 Catch
                 Finally
                     If Not colSelected Is Nothing Then
@@ -45,18 +45,18 @@ Public Class ProgressPlusIntegration
                     Runtime.InteropServices.Marshal.ReleaseComObject(OutExp)
                 End Try
             End If
-            If tmpEvent Is Nothing Then
+            If objSelectedItem Is Nothing Then
                 strEmailAddress = ""
             Else
                 Try
                     ' Late binding lets any item type be read. Items without this property throw,
                     ' and strFrom stays "".
-                    strFrom = tmpEvent.GetType.InvokeMember("SenderEmailAddress", Reflection.BindingFlags.GetProperty, Nothing, tmpEvent, Nothing).ToString
+                    strFrom = objSelectedItem.GetType.InvokeMember("SenderEmailAddress", Reflection.BindingFlags.GetProperty, Nothing, objSelectedItem, Nothing).ToString
                 Catch
                 Finally
-                    ' The item is released in Finally, so tmpEvent must not be used after this
-                    ' block.
-                    Runtime.InteropServices.Marshal.ReleaseComObject(tmpEvent)
+                    ' The item is released in Finally, so objSelectedItem must not be used after
+                    ' this block.
+                    Runtime.InteropServices.Marshal.ReleaseComObject(objSelectedItem)
                 End Try
                 Dim olNameSpace As Microsoft.Office.Interop.Outlook.NameSpace
                 Dim sUser As String
